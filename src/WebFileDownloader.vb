@@ -1,0 +1,50 @@
+Imports system
+Imports System.Windows.Threading
+
+
+''' <summary>
+''' This class is to be used for downloading files. It downloads files in a thread-safe manner, ie the UI will not freeze
+''' </summary>
+
+Partial Friend Class WebFileDownloader
+    Public Event AmountDownloadedChanged As AmountDownloadedChangedEventHandler
+    Public Event FileDownloadComplete As FileDownloadCompleteEventHandler
+    Public Event FileDownloadFailed As FileDownloadFailedEventHandler
+    Public Event FileDownloadSizeObtained As FileDownloadSizeObtainedEventHandler
+
+    ''' <summary>
+    ''' Creates a new instance of the WebDownloader, ready to be used
+    ''' </summary>
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Uses binary units: 1536 shows as "1.50KB", 1048576 as "1.00MB". Zero and negative sizes
+    ''' take the bytes branch.
+    ''' </summary>
+    Public Shared Function FormatFileSize(ByVal bytes As Long) As String
+        If bytes < 1024 Then
+            Return String.Format("{0:0} bytes", bytes)
+        ElseIf bytes < 1.048576E+06 Then
+            ' No provider is passed, so the decimal separator follows the current culture.
+            Return String.Format("{0:###0.00}KB", bytes / 1024.0)
+        ElseIf bytes < 1.073741824E+09 Then
+            Return String.Format("{0:###0.00}MB", bytes / 1024.0 / 1024.0)
+        Else
+            ' There is no larger unit, so 2 TiB shows as "2048.00GB".
+            Return String.Format("{0:###0.00}GB", bytes / 1024.0 / 1024.0 / 1024.0)
+        End If
+    End Function
+
+#Region "Private Classes"
+
+#End Region
+
+End Class
+
+
+
+
+
+#Region "Public Classes"
+#End Region
