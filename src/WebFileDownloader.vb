@@ -47,4 +47,20 @@ End Class
 
 
 #Region "Public Classes"
+''' <summary>
+''' Carries the bytes downloaded so far.
+''' </summary>
+Public Delegate Sub AmountDownloadedChangedEventHandler(ByVal bytesDownloaded As Long)
+''' <summary>
+''' Raised when the whole file has been written.
+''' </summary>
+Public Delegate Sub FileDownloadCompleteEventHandler()
+''' <summary>
+''' Carries the exception that stopped the download.
+''' </summary>
+Public Delegate Sub FileDownloadFailedEventHandler(ByVal ex As Exception)
+''' <summary>
+''' Carries the file's size in bytes.
+''' </summary>
+Public Delegate Sub FileDownloadSizeObtainedEventHandler(ByVal fileSize As Long)
 #End Region

@@ -66,6 +66,22 @@ Namespace My
         ''' </summary>
         <Global.Microsoft.VisualBasic.MyGroupCollection("System.Windows.Window", "Create__Instance__", "Dispose__Instance__", "My.MyWpfExtenstionModule.Windows")>
         Friend NotInheritable Class MyWindows
+            ''' <summary>
+            ''' Creates the window on first use and returns the one already held after that.
+            ''' </summary>
+            Private Shared Function Create__Instance__(Of T As {New, Global.System.Windows.Window})(ByVal Instance As T) As T
+                If Instance Is Nothing Then
+                    Return New T()
+                End If
+                Return Instance
+            End Function
+
+            ''' <summary>
+            ''' Releases the window held in the property's field.
+            ''' </summary>
+            Private Sub Dispose__Instance__(Of T As Global.System.Windows.Window)(ByRef instance As T)
+                instance = Nothing
+            End Sub
         End Class
     End Module
 End Namespace
