@@ -19,6 +19,34 @@ Partial Friend Class WebFileDownloader
     End Sub
 
     ''' <summary>
+    ''' Downloads URL into the file Location in chunks, raising the events on the calling thread.
+    ''' Returns True once the file is complete; on any failure raises FileDownloadFailed and returns False.
+    ''' </summary>
+    Public Function DownloadFileWithProgress(ByVal URL As String, ByVal Location As String) As Boolean
+        Try
+            Using response As Net.WebResponse = Net.WebRequest.Create(URL).GetResponse()
+                RaiseEvent FileDownloadSizeObtained(response.ContentLength)
+                Using body As IO.Stream = response.GetResponseStream(), file As New IO.FileStream(Location, IO.FileMode.Create)
+                    Dim buffer(4095) As Byte
+                    Dim total As Long = 0
+                    Dim read As Integer = body.Read(buffer, 0, buffer.Length)
+                    While read > 0
+                        file.Write(buffer, 0, read)
+                        total += read
+                        RaiseEvent AmountDownloadedChanged(total)
+                        read = body.Read(buffer, 0, buffer.Length)
+                    End While
+                End Using
+            End Using
+        Catch ex As Exception
+            RaiseEvent FileDownloadFailed(ex)
+            Return False
+        End Try
+        RaiseEvent FileDownloadComplete()
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Uses binary units: 1536 shows as "1.50KB", 1048576 as "1.00MB". Zero and negative sizes
     ''' take the bytes branch.
     ''' </summary>
