@@ -23,10 +23,10 @@ Friend Class ThreadSafeProgress
 
     Friend Property Value() As Double
         Get
-            Return DirectCast(_progressBar, Object).Value
+            Return _progressBar.Value
         End Get
         Set(ByVal value As Double)
-            Write(Sub(state) DirectCast(_progressBar, Object).Value = value)
+            Write(Sub(state) _progressBar.Value = value)
         End Set
     End Property
 
