@@ -53,10 +53,10 @@ Partial Friend Class WebFileDownloader
     Public Shared Function FormatFileSize(ByVal bytes As Long) As String
         If bytes < 1024 Then
             Return String.Format("{0:0} bytes", bytes)
-        ElseIf bytes < 1.048576E+06 Then
+        ElseIf bytes < 1048576 Then
             ' No provider is passed, so the decimal separator follows the current culture.
             Return String.Format("{0:###0.00}KB", bytes / 1024.0)
-        ElseIf bytes < 1.073741824E+09 Then
+        ElseIf bytes < 1073741824 Then
             Return String.Format("{0:###0.00}MB", bytes / 1024.0 / 1024.0)
         Else
             ' There is no larger unit, so 2 TiB shows as "2048.00GB".
