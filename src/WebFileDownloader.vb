@@ -1,4 +1,4 @@
-Imports system
+Imports System
 Imports System.Windows.Threading
 
 
